@@ -112,18 +112,18 @@ Partial Class Form1
         '
         'txtFileMask
         '
-        Me.txtFileMask.DataBindings.Add(New System.Windows.Forms.Binding("Text", My.MySettings.Default, "txtFileMask", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
+        Me.txtFileMask.DataBindings.Add(New System.Windows.Forms.Binding("Text", Global.My.MySettings.Default, "txtFileMask", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         resources.ApplyResources(Me.txtFileMask, "txtFileMask")
         Me.txtFileMask.Name = "txtFileMask"
-        Me.txtFileMask.Text = My.MySettings.Default.txtFileMask
+        Me.txtFileMask.Text = Global.My.MySettings.Default.txtFileMask
         Me.ToolTip1.SetToolTip(Me.txtFileMask, resources.GetString("txtFileMask.ToolTip"))
         '
         'chkRecursiveCheck
         '
         resources.ApplyResources(Me.chkRecursiveCheck, "chkRecursiveCheck")
-        Me.chkRecursiveCheck.Checked = My.MySettings.Default.chkRecursiveCheck
+        Me.chkRecursiveCheck.Checked = Global.My.MySettings.Default.chkRecursiveCheck
         Me.chkRecursiveCheck.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.chkRecursiveCheck.DataBindings.Add(New System.Windows.Forms.Binding("Checked", My.MySettings.Default, "chkRecursiveCheck", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
+        Me.chkRecursiveCheck.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Global.My.MySettings.Default, "chkRecursiveCheck", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.chkRecursiveCheck.Name = "chkRecursiveCheck"
         Me.chkRecursiveCheck.UseVisualStyleBackColor = True
         '
@@ -216,8 +216,8 @@ Partial Class Form1
         'chkRenameFolders
         '
         resources.ApplyResources(Me.chkRenameFolders, "chkRenameFolders")
-        Me.chkRenameFolders.Checked = My.MySettings.Default.chkRenameFolders
-        Me.chkRenameFolders.DataBindings.Add(New System.Windows.Forms.Binding("Checked", My.MySettings.Default, "chkRenameFolders", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
+        Me.chkRenameFolders.Checked = Global.My.MySettings.Default.chkRenameFolders
+        Me.chkRenameFolders.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Global.My.MySettings.Default, "chkRenameFolders", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.chkRenameFolders.Name = "chkRenameFolders"
         Me.chkRenameFolders.UseVisualStyleBackColor = True
         '

@@ -28,18 +28,22 @@ Public Class Form1
         treeFolders.RootFolder = Environment.SpecialFolder.MyComputer
         treeFolders.Populate()
         ' The parent of the System folder is the Windows folder. For example, C:\Windows\System32
-        ' gives C:\Windows. That folder and Program Files are disabled in the tree.
+        ' gives C:\Windows. That folder and Program Files are disabled in the tree. Where there is
+        ' no System folder, as under Mono on Linux, nothing is disabled.
         Dim disabledFolderPath As String = Environment.GetFolderPath(Environment.SpecialFolder.System)
-        Dim disabledFolder As DirectoryInfo = New DirectoryInfo(disabledFolderPath)
-        Dim disabledFolderParentPath As String = disabledFolder.Parent.FullName
+        If disabledFolderPath.Length > 0 Then
+            Dim disabledFolder As DirectoryInfo = New DirectoryInfo(disabledFolderPath)
+            Dim disabledFolderParentPath As String = disabledFolder.Parent.FullName
 
-        treeFolders.DisabledFolders.Add(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles))
-        treeFolders.DisabledFolders.Add(disabledFolderParentPath)
+            treeFolders.DisabledFolders.Add(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles))
+            treeFolders.DisabledFolders.Add(disabledFolderParentPath)
+        End If
 
         For Each n As TreeNodePath In treeFolders.Nodes
             rootPaths.Add(n.Path)
         Next
-        provider.FileMask = txtFileMask.Text
+        ' The new provider takes the mask and the mask type chosen.
+        setMask()
     End Sub
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' If any step throws, the message is shown and the remaining steps are skipped.
@@ -51,11 +55,11 @@ Public Class Form1
             treeFolders.ContextMenuStripHandlers = New EventHandler() {AddressOf Me.ToolStripMenuItemExpandAll_Click, _
                 AddressOf Me.ToolStripMenuItemCollapseAll_Click, AddressOf Me.ToolStripMenuItemRefresh_Click}
 
-            txtFileMask.Text = My.Settings.FileMask
+            txtFileMask.Text = Global.My.Settings.FileMask
             ' An empty setting keeps the designer default of 4 digits.
-            If My.Settings.NumDigits.Length > 0 Then
+            If Global.My.Settings.NumDigits.Length > 0 Then
 
-                udNumDigits.Value = CInt(My.Settings.NumDigits)
+                udNumDigits.Value = CInt(Global.My.Settings.NumDigits)
             End If
 
             InitLoadFolders()
@@ -76,9 +80,9 @@ Public Class Form1
             lstVals.SetDataSourceOf(cbFileMaskType)
             ' Setting these indices raises SelectedIndexChanged. setMask exits early without a
             ' provider, so InitLoadFolders must run before this.
-            cbFileMaskType.SelectedIndex = My.Settings.cbFileMaskType
-            cbRenameType.SelectedIndex = CInt(My.Settings.cbRenameType)
-            cbCheckDepth.SelectedIndex = My.Settings.cbCheckDepth
+            cbFileMaskType.SelectedIndex = Global.My.Settings.cbFileMaskType
+            cbRenameType.SelectedIndex = CInt(Global.My.Settings.cbRenameType)
+            cbCheckDepth.SelectedIndex = Global.My.Settings.cbCheckDepth
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -89,13 +93,13 @@ Public Class Form1
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' These values are restored in Form1_Load.
-        My.Settings.FileMask = txtFileMask.Text
-        My.Settings.NumDigits = udNumDigits.Value
-        My.Settings.cbFileMaskType = cbFileMaskType.SelectedIndex
-        My.Settings.cbRenameType = cbRenameType.SelectedIndex
-        My.Settings.cbCheckDepth = cbCheckDepth.SelectedIndex
+        Global.My.Settings.FileMask = txtFileMask.Text
+        Global.My.Settings.NumDigits = udNumDigits.Value
+        Global.My.Settings.cbFileMaskType = cbFileMaskType.SelectedIndex
+        Global.My.Settings.cbRenameType = cbRenameType.SelectedIndex
+        Global.My.Settings.cbCheckDepth = cbCheckDepth.SelectedIndex
 
-        My.Settings.Save()
+        Global.My.Settings.Save()
     End Sub
 
 
@@ -308,6 +312,11 @@ Public Class Form1
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Process.Start("http://project-home.example/")
+        Try
+            Process.Start("http://project-home.example/")
+        Catch ex As System.ComponentModel.Win32Exception
+            ' Mono on Linux opens no address by itself: the desktop's opener takes it.
+            Process.Start("xdg-open", "http://project-home.example/")
+        End Try
     End Sub
 End Class

@@ -252,8 +252,9 @@ Public Class RenameUtils
         ' handled.
         For Each d3 In d1.GetDirectories
             n2 = n1.GetChildNode(d3.Name, False)
-            ' The target tree is mirrored for every subfolder, including unchecked ones.
-            Dim d4 As DirectoryInfo = d2.CreateSubdirectory(d3.Name)
+            ' The target tree is mirrored for every subfolder, including unchecked ones. Mono's
+            ' CreateSubdirectory refuses the root "/", so the folder is created by its full path.
+            Dim d4 As DirectoryInfo = Directory.CreateDirectory(Path.Combine(d2.FullName, d3.Name))
             If n2 IsNot Nothing Then
                 If n2.Checked OrElse n2.HasChildNodesChecked() Then
                     Me.renameAllFilesOfMaskRecursive(d3, d4, n2)
@@ -279,13 +280,13 @@ Public Class RenameUtils
                     ' is capped at 100.
                     pct = CInt(((_iFile - Me.StartNumber) * 100) / Me.FileList.Count)
                     If pct > 100 Then pct = 100
+                    Dim sCurrNameNoExt As String = Path.GetFileNameWithoutExtension(fi.Name)
+                    Dim sCurrExt As String = fi.Extension
+                    ' Number 7, "report" and ".pdf" give "(007) report.pdf".
+                    nameFormat = "(" & Me.GetFormatString(0) & ") {1}{2}"
+                    Me.CurrNewName = String.Format(nameFormat, Me._iFile, sCurrNameNoExt, sCurrExt)
                     If Not Me.TestMode Then
                         Try
-                            Dim sCurrNameNoExt As String = Path.GetFileNameWithoutExtension(fi.Name)
-                            Dim sCurrExt As String = fi.Extension
-                            ' Number 7, "report" and ".pdf" give "(007) report.pdf".
-                            nameFormat = "(" & Me.GetFormatString(0) & ") {1}{2}"
-                            Me.CurrNewName = String.Format(nameFormat, Me._iFile, sCurrNameNoExt, sCurrExt)
                             ' Encrypt takes precedence when both flags are set.
                             If Me.Encrypt Then
                                 Me.EncryptFile(fi, d2)
