@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Drives Form1 as a user would: it opens the window, answers the dialogs that the window opens
 ''' and pumps its messages until a run is over.

@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Reflection
-
 ''' <summary>
 ''' One test for each job of the program, through Form1 as a user works it, on folders made here.
 ''' </summary>

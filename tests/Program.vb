@@ -1,7 +1,3 @@
-Imports NUnit.Framework.Api
-Imports NUnit.Framework.Interfaces
-Imports NUnit.Framework.Internal
-
 ''' <summary>
 ''' Runs the tests in this process, so that Application.StartupPath is this folder, which holds
 ''' mct_courses.txt as the program's folder does. The exit code is the number of failures.

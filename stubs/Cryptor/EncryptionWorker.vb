@@ -1,7 +1,5 @@
 ' Stand-in for the outside library Cryptor, which is not to be had here: it encrypts and decrypts
 ' a file with AES, the key derived from a password, with only the members that MassiveRename calls.
-Imports System.IO
-Imports System.Security.Cryptography
 
 Public Class EncryptionWorker
     ''' <summary>Added to the name of an encrypted file, and taken off again by decrypting.</summary>

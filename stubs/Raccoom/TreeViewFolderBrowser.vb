@@ -1,8 +1,6 @@
 ' Stand-in for the folder tree of the outside library Raccoom.Windows.Forms, which is not to be had
 ' here: a TreeView with check boxes that reads the file system through System.IO, with only the
 ' members that MassiveRename calls.
-Imports System.Collections.Specialized
-Imports System.IO
 
 Public Enum CheckboxBehaviorMode
     Standard

@@ -1,6 +1,5 @@
 ' Stand-in for the Shell32 data provider of the outside library Raccoom.Windows.Forms: it holds the
 ' tree's file settings and matches file masks, with only the members that MassiveRename calls.
-Imports System.Text.RegularExpressions
 
 Public Class TreeViewFolderBrowserDataProviderShell32
     ''' <summary>Kept only: the tree has no shell context menu here.</summary>
