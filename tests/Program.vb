@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Runs the tests in this process, so that Application.StartupPath is this folder, which holds
-''' mct_courses.txt as the program's folder does. The exit code is the number of failures.
+''' mct_courses.txt as the program's folder does. The exit code is the number of failures, or 1
+''' when no test passed.
 ''' </summary>
 Module Program
     Function Main() As Integer

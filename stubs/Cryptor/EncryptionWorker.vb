@@ -4,8 +4,10 @@
 Public Class EncryptionWorker
     ''' <summary>Added to the name of an encrypted file, and taken off again by decrypting.</summary>
     Public Const Extension As String = ".enc"
-    Private Shared ReadOnly Magic As Byte() = System.Text.Encoding.ASCII.GetBytes("CRYPTOR1")
+    Private Const Mark As String = "CRYPTOR1"
+    Private Shared ReadOnly Magic As Byte() = System.Text.Encoding.ASCII.GetBytes(Mark)
     Private Const SaltSize As Integer = 16
+    Private Const IvSize As Integer = 16
     Private Const MacSize As Integer = 32
 
     Private _password As String
@@ -39,10 +41,9 @@ Public Class EncryptionWorker
     ''' and an HMAC-SHA256 of all that; decrypting with a wrong password fails before anything is written.
     ''' </summary>
     Public Sub TransformFile()
-        Dim data As Byte() = File.ReadAllBytes(_inputFile)
-        Dim result As Byte() = If(Encrypt, Seal(data), Open(data))
         If File.Exists(OutputFile) Then Throw New IOException(OutputFile & " exists already.")
-        File.WriteAllBytes(OutputFile, result)
+        Dim data As Byte() = File.ReadAllBytes(_inputFile)
+        File.WriteAllBytes(OutputFile, If(Encrypt, Seal(data), Open(data)))
         If _deleteInput Then File.Delete(_inputFile)
     End Sub
 
@@ -66,9 +67,8 @@ Public Class EncryptionWorker
     End Function
 
     Private Function Open(ByVal data As Byte()) As Byte()
-        Dim headerSize As Integer = Magic.Length + SaltSize + 16
-        If data.Length < headerSize + MacSize OrElse
-            Not System.Text.Encoding.ASCII.GetString(data, 0, Magic.Length).Equals(System.Text.Encoding.ASCII.GetString(Magic)) Then
+        Dim headerSize As Integer = Magic.Length + SaltSize + IvSize
+        If data.Length < headerSize + MacSize OrElse System.Text.Encoding.ASCII.GetString(data, 0, Magic.Length) <> Mark Then
             Throw New CryptographicException(_inputFile & " is not an encrypted file.")
         End If
         Dim salt(SaltSize - 1) As Byte
@@ -82,8 +82,8 @@ Public Class EncryptionWorker
         Next
         If differences <> 0 Then Throw New CryptographicException("Wrong password for " & _inputFile & ".")
         Using aes As Aes = CreateAes(key)
-            Dim iv(15) As Byte
-            Array.Copy(data, Magic.Length + SaltSize, iv, 0, 16)
+            Dim iv(IvSize - 1) As Byte
+            Array.Copy(data, Magic.Length + SaltSize, iv, 0, IvSize)
             aes.IV = iv
             Return aes.CreateDecryptor().TransformFinalBlock(data, headerSize, bodyLength - headerSize)
         End Using
