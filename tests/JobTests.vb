@@ -167,6 +167,10 @@
             Driver.Pump(Function() d.Messages.Count > 0)
             Assert.That(d.Messages, [Is].EqualTo({Global.MassiveRename.My.Resources.WorkCanceled}))
             Assert.That(FileNames(_root).Count(Function(n) n.EndsWith(".txt")), [Is].GreaterThan(0))
+            ' The next Start renames and encrypts no further file.
+            Dim encrypted As Integer = FileNames(_root).Count(Function(n) n.EndsWith(".enc"))
+            d.Run(d.Form.btnUnzip)
+            Assert.That(FileNames(_root).Count(Function(n) n.EndsWith(".enc")), [Is].EqualTo(encrypted))
         End Using
     End Sub
 
@@ -205,6 +209,7 @@
             node.Checked = True
             d.Password = "wrong"
             d.Run(d.Form.btnDecrypt)
+            Assert.That(d.Messages, Has.Count.EqualTo(1))
             Assert.That(File.ReadAllBytes(Path.Combine(_root, "a.txt.enc")), [Is].EqualTo(cipher))
 
             node.Checked = False
@@ -280,6 +285,16 @@
             utils.DeleteAllInDir()
             Assert.That(FileNames(_root), [Is].EqualTo({"a.txt", "b.txt"}))
             Assert.That(FileNames(Path.Combine(_root, "sub")), [Is].Empty)
+
+            ' With no root folders and no tree, SourceDir and TargetDir take every file of the mask.
+            Make("sub/c.txt")
+            Dim plain As New RenameUtils With {.SourceDir = _root, .TargetDir = _root, .NumDigits = 2, .StartNumber = 1,
+                .Provider = New TreeViewFolderBrowserDataProviderShell32 With {.FileMask = "*.txt", .MaskInclude = True}}
+            plain.DoWork(0)
+            Assert.That(plain.FileList.Count, [Is].EqualTo(3))
+            plain.DoWork(1)
+            Assert.That(FileNames(Path.Combine(_root, "sub")), [Is].EqualTo({"(01) c.txt"}))
+            Assert.That(FileNames(_root).Select(Function(n) n.Substring(0, 5)), [Is].EqualTo({"(02) ", "(03) "}))
         End Using
     End Sub
 

@@ -39,6 +39,8 @@ Public Class Form1
             treeFolders.DisabledFolders.Add(disabledFolderParentPath)
         End If
 
+        ' The roots are read anew at each reload, so no root is walked twice.
+        rootPaths.Clear()
         For Each n As TreeNodePath In treeFolders.Nodes
             rootPaths.Add(n.Path)
         Next
@@ -208,12 +210,18 @@ Public Class Form1
 
         If e.Cancelled Then
             MessageBox.Show(My.Resources.WorkCanceled, "Message", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        ElseIf e.Error IsNot Nothing Then
+            ' A failed scan does not go on to the list, and a failed rename is not taken for done.
+            MessageBox.Show(e.Error.Message, "Message", MessageBoxButtons.OK, MessageBoxIcon.Error)
         ElseIf _renUtils.CurrWorkType = 0 Then ' scan
             DoRenameWork()
         Else ' rename
             RefreshNode(treeFolders.SelectedNode)
+        End If
 
-            ' The flags are cleared only after a rename pass that was not cancelled.
+        ' The flags are kept only while the rename pass that the list started runs; a cancelled,
+        ' failed, declined or finished run clears them, so the next Start renames.
+        If Not IsWorking Then
             _renUtils.Encrypt = False
             _renUtils.Decrypt = False
         End If

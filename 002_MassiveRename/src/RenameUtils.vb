@@ -249,20 +249,23 @@ Public Class RenameUtils
         Dim n2 As TreeNodePath
 
         ' Children go first so this folder is renamed only after everything inside it has been
-        ' handled.
+        ' handled. With no tree node (SourceDir and TargetDir in place of root folders), every
+        ' folder and every file of the mask is taken, as if checked.
         For Each d3 In d1.GetDirectories
-            n2 = n1.GetChildNode(d3.Name, False)
+            n2 = n1?.GetChildNode(d3.Name, False)
             ' The target tree is mirrored for every subfolder, including unchecked ones. Mono's
             ' CreateSubdirectory refuses the root "/", so the folder is created by its full path.
             Dim d4 As DirectoryInfo = Directory.CreateDirectory(Path.Combine(d2.FullName, d3.Name))
-            If n2 IsNot Nothing Then
+            If n1 Is Nothing Then
+                Me.renameAllFilesOfMaskRecursive(d3, d4, Nothing)
+            ElseIf n2 IsNot Nothing Then
                 If n2.Checked OrElse n2.HasChildNodesChecked() Then
                     Me.renameAllFilesOfMaskRecursive(d3, d4, n2)
                 End If
             End If
         Next
 
-        If n1.Checked OrElse n1.HasChildNodesChecked() Then
+        If n1 Is Nothing OrElse n1.Checked OrElse n1.HasChildNodesChecked() Then
             For Each fi In d1.GetFiles
                 ' Cancelling stops before the folder label step, so the current folder keeps its
                 ' name. DweArgs must be set whenever Worker is.
@@ -274,8 +277,8 @@ Public Class RenameUtils
                     Continue For
                 End If
 
-                currNode = n1.GetChildNode(fi.Name, True)
-                If currNode IsNot Nothing AndAlso currNode.Checked Then
+                currNode = n1?.GetChildNode(fi.Name, True)
+                If n1 Is Nothing OrElse (currNode IsNot Nothing AndAlso currNode.Checked) Then
                     ' With StartNumber 1, _iFile 6 and 20 listed files, progress is 25. The result
                     ' is capped at 100.
                     pct = CInt(((_iFile - Me.StartNumber) * 100) / Me.FileList.Count)
@@ -360,7 +363,7 @@ Public Class RenameUtils
         ' A folder is labelled only if it is checked and at least one number was assigned in its
         ' subtree. iStart 5, iEnd 12 and NumDigits 3 give "[005,011]", placed before the name for
         ' type 0 and after it otherwise.
-        If Me.RenameFolders AndAlso n1.Checked AndAlso iEnd > iStart Then
+        If Me.RenameFolders AndAlso (n1 Is Nothing OrElse n1.Checked) AndAlso iEnd > iStart Then
             Dim nameFormat As String = String.Format("{0},{1}", Me.GetFormatString(0), Me.GetFormatString(1))
             cFormatted = String.Format("[" & nameFormat & "]", iStart, iEnd - 1)
             If Me.RenameFolderType = 0 Then
@@ -481,8 +484,9 @@ Public Class RenameUtils
         Dim n2 As TreeNodePath
 
         Try
-            ' Only folders that are checked or have checked descendants are counted and scanned.
-            If n1.Checked OrElse n1.HasChildNodesChecked Then
+            ' Only folders that are checked or have checked descendants are counted and scanned;
+            ' with no tree node (SourceDir in place of root folders), every folder and file of the mask.
+            If n1 Is Nothing OrElse n1.Checked OrElse n1.HasChildNodesChecked Then
                 If Not Me._folderList.Contains(d1.FullName) Then
                     Me._iFolders += 1
                     Me._folderList.Add(d1.FullName)
@@ -493,16 +497,16 @@ Public Class RenameUtils
                         Continue For
                     End If
 
-                    currNode = n1.GetChildNode(fi.Name, True)
-                    If currNode IsNot Nothing Then
-                        If currNode.Checked Then
+                    currNode = n1?.GetChildNode(fi.Name, True)
+                    If n1 Is Nothing OrElse currNode IsNot Nothing Then
+                        If n1 Is Nothing OrElse currNode.Checked Then
                             ' A path already listed is skipped, so overlapping roots do not count
                             ' a file twice.
                             If Not _fileList.Contains(fi.FullName) Then
                                 Me._fileList.Add(fi.FullName)
                                 ' Progress is measured against NumChecked. Five found of 20
-                                ' checked gives 25, capped at 100.
-                                i = CInt((Me._fileList.Count * 100) / Me.NumChecked)
+                                ' checked gives 25, capped at 100. With no tree it stays 0.
+                                If Me.NumChecked > 0 Then i = CInt((Me._fileList.Count * 100) / Me.NumChecked)
                                 If i > 100 Then i = 100
                                 Me.CurrNewName = fi.Name
                                 Dim rpa As New RenameProgressArgs(currNode, Me.CurrNewName)
@@ -516,8 +520,10 @@ Public Class RenameUtils
 
             End If
             For Each d2 In d1.GetDirectories
-                n2 = n1.GetChildNode(d2.Name, False)
-                If n2 IsNot Nothing Then
+                n2 = n1?.GetChildNode(d2.Name, False)
+                If n1 Is Nothing Then
+                    Me.findAllFilesOfMasksRec(d2, Nothing)
+                ElseIf n2 IsNot Nothing Then
                     If n2.Checked OrElse n2.HasChildNodesChecked Then
                         Me.findAllFilesOfMasksRec(d2, n2)
                     End If
@@ -527,7 +533,7 @@ Public Class RenameUtils
             ' An IO failure drops this folder from RootFolders if it is a root, so renaming skips
             ' it. Any failure ends only this subtree, because each recursive call catches its own.
             If TypeOf ex Is System.IO.IOException Then
-                If Me.RootFolders.Contains(n1.Path) Then
+                If n1 IsNot Nothing AndAlso Me.RootFolders.Contains(n1.Path) Then
                     Me.RootFolders.Remove(n1.Path)
                 End If
             End If

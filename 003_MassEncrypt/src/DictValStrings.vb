@@ -17,7 +17,7 @@ Public Class DictValStrings
                 ' With no space, IndexOf gives -1 and the whole line, number included, becomes the
                 ' value.
                 Dim firstSpaceIndex As Integer = alllines(i).Trim().IndexOf(CChar(" "))
-                uniqValue = DictValStrings.ReplaceNonAlphaChars(alllines(i).Substring(firstSpaceIndex + 1).Trim())
+                uniqValue = DictValStrings.ReplaceNonAlphaChars(alllines(i).Trim().Substring(firstSpaceIndex + 1).Trim())
                 Me.Add(uniqKey, uniqValue)
             End If
         Next
