@@ -207,7 +207,7 @@ Public Class RenameUtils
         _iFile = Me.StartNumber
         If _rootFolders.Count > 0 Then
             Dim d2 As DirectoryInfo
-            Dim d3 As TreeNodePath
+            Dim n1 As TreeNodePath
             Dim s As String
             Dim e As StringEnumerator = _rootFolders.GetEnumerator
             Do While e.MoveNext
@@ -216,8 +216,8 @@ Public Class RenameUtils
                 d1 = New DirectoryInfo(s)
                 ' Source and target are the same folder, so files are renamed in place.
                 d2 = New DirectoryInfo(s)
-                d3 = TreeViewFolderBrowser.GetRootNode(s)
-                renameAllFilesOfMaskRecursive(d1, d2, d3)
+                n1 = TreeViewFolderBrowser.GetRootNode(s)
+                renameAllFilesOfMaskRecursive(d1, d2, n1)
             Loop
         Else
             Dim d1 As New DirectoryInfo(Me._sourceDir)
@@ -289,40 +289,37 @@ Public Class RenameUtils
                     nameFormat = "(" & Me.GetFormatString(0) & ") {1}{2}"
                     Me.CurrNewName = String.Format(nameFormat, Me._iFile, sCurrNameNoExt, sCurrExt)
                     If Not Me.TestMode Then
-                        Try
-                            ' Encrypt takes precedence when both flags are set.
-                            If Me.Encrypt Then
-                                Me.EncryptFile(fi, d2)
-                            ElseIf Me.Decrypt Then
-                                Me.DecryptFile(fi, d2)
-                            Else
-                                ' In a folder whose name contains "mct", a file whose leading
-                                ' number is in the course list gets its title appended instead of
-                                ' a sequence number. Val("12 intro.mp4") gives 12.
-                                If d1.Name.ToLower.Contains("mct") Then
-                                    num = CInt(Val(fi.Name))
-                                    If num > 0 AndAlso Me._dCourses.ContainsKey(num) Then
-                                        s = Me._dCourses.Item(num)
-                                        If Not sCurrNameNoExt.Contains(s) Then
-                                            Me.CurrNewName = sCurrNameNoExt & " " & s & sCurrExt
-                                        End If
-                                    End If
-                                End If
-
-                                ' The comparison ignores case, so a change in case alone is never
-                                ' applied.
-                                If String.Compare(fi.Name, Me.CurrNewName, True) <> 0 Then
-                                    'only rename if actual name is different
-                                    newName = System.IO.Path.Combine(d2.FullName, Me.CurrNewName)
-                                    ' If the target name already exists, the file keeps its name.
-                                    ' The counter still advances.
-                                    If Not File.Exists(newName) Then
-                                        fi.MoveTo(newName)
+                        ' Encrypt takes precedence when both flags are set.
+                        If Me.Encrypt Then
+                            Me.EncryptFile(fi, d2)
+                        ElseIf Me.Decrypt Then
+                            Me.DecryptFile(fi, d2)
+                        Else
+                            ' In a folder whose name contains "mct", a file whose leading
+                            ' number is in the course list gets its title appended instead of
+                            ' a sequence number. Val("12 intro.mp4") gives 12.
+                            If d1.Name.ToLower.Contains("mct") Then
+                                num = CInt(Val(fi.Name))
+                                If num > 0 AndAlso Me._dCourses.ContainsKey(num) Then
+                                    s = Me._dCourses.Item(num)
+                                    If Not sCurrNameNoExt.Contains(s) Then
+                                        Me.CurrNewName = sCurrNameNoExt & " " & s & sCurrExt
                                     End If
                                 End If
                             End If
-                        Finally
-                        End Try
+
+                            ' The comparison ignores case, so a change in case alone is never
+                            ' applied.
+                            If String.Compare(fi.Name, Me.CurrNewName, True) <> 0 Then
+                                'only rename if actual name is different
+                                newName = System.IO.Path.Combine(d2.FullName, Me.CurrNewName)
+                                ' If the target name already exists, the file keeps its name.
+                                ' The counter still advances.
+                                If Not File.Exists(newName) Then
+                                    fi.MoveTo(newName)
+                                End If
+                            End If
+                        End If
                     Else
                         ' Test mode changes no files. It still numbers and reports each file,
                         ' slowly enough to watch.
@@ -461,12 +458,12 @@ Public Class RenameUtils
             Dim s() As String
             ' Iterates over a copy, because the IOException handler removes entries from
             ' RootFolders during the walk.
-            Dim n As StringCollection = New StringCollection
+            Dim rootsCopy As StringCollection = New StringCollection
             ReDim s(Me.RootFolders.Count - 1)
             Me.RootFolders.CopyTo(s, 0)
-            n.AddRange(s)
+            rootsCopy.AddRange(s)
             Dim sNext As String
-            Dim e As StringEnumerator = n.GetEnumerator
+            Dim e As StringEnumerator = rootsCopy.GetEnumerator
             Do While e.MoveNext
                 sNext = e.Current
                 d1 = New DirectoryInfo(sNext)
@@ -479,7 +476,7 @@ Public Class RenameUtils
     Private Sub findAllFilesOfMasksRec(ByVal d1 As DirectoryInfo, ByVal n1 As TreeNodePath)
         Dim fi As FileInfo
         Dim currNode As TreeNodePath
-        Dim i As Integer
+        Dim pct As Integer
         Dim d2 As DirectoryInfo
         Dim n2 As TreeNodePath
 
@@ -506,12 +503,12 @@ Public Class RenameUtils
                                 Me._fileList.Add(fi.FullName)
                                 ' Progress is measured against NumChecked. Five found of 20
                                 ' checked gives 25, capped at 100. With no tree it stays 0.
-                                If Me.NumChecked > 0 Then i = CInt((Me._fileList.Count * 100) / Me.NumChecked)
-                                If i > 100 Then i = 100
+                                If Me.NumChecked > 0 Then pct = CInt((Me._fileList.Count * 100) / Me.NumChecked)
+                                If pct > 100 Then pct = 100
                                 Me.CurrNewName = fi.Name
                                 Dim rpa As New RenameProgressArgs(currNode, Me.CurrNewName)
                                 If Me.Worker IsNot Nothing Then
-                                    Me.Worker.ReportProgress(i, rpa)
+                                    Me.Worker.ReportProgress(pct, rpa)
                                 End If
                             End If
                         End If
