@@ -16,7 +16,7 @@ Public Class DictValStrings
             If uniqKey > 0 AndAlso Not Me.ContainsKey(uniqKey) Then
                 ' With no space, IndexOf gives -1 and the whole line, number included, becomes the
                 ' value.
-                Dim firstSpaceIndex As Integer = alllines(i).Trim().IndexOf(CChar(" "))
+                Dim firstSpaceIndex As Integer = alllines(i).Trim().IndexOf(" "c)
                 uniqValue = DictValStrings.ReplaceNonAlphaChars(alllines(i).Trim().Substring(firstSpaceIndex + 1).Trim())
                 Me.Add(uniqKey, uniqValue)
             End If
