@@ -173,7 +173,7 @@ Public Class Form1
 
         tsPB1.Visible = IsWorking
         If Not IsWorking Then tsSB1.Text = ""
-        btnUnzip.Text = IIf(Not IsWorking, My.Resources.UnzipButton1_1, My.Resources.UnzipButton1_2)
+        btnUnzip.Text = IIf(Not IsWorking, My.Resources.UnzipButtonStart, My.Resources.UnzipButtonCancel)
     End Sub
 
     Private Sub bkgWork1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bkgWork1.DoWork

@@ -34,15 +34,15 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property UnzipButton1_1() As String
+        Friend ReadOnly Property UnzipButtonStart() As String
             Get
-                Return ResourceManager.GetString("UnzipButton1_1")
+                Return ResourceManager.GetString("UnzipButtonStart")
             End Get
         End Property
 
-        Friend ReadOnly Property UnzipButton1_2() As String
+        Friend ReadOnly Property UnzipButtonCancel() As String
             Get
-                Return ResourceManager.GetString("UnzipButton1_2")
+                Return ResourceManager.GetString("UnzipButtonCancel")
             End Get
         End Property
 
