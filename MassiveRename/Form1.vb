@@ -304,8 +304,6 @@ Public Class Form1
         RunMassiveWork()
     End Sub
 
-    Private _passWord As String
-
     Private Sub btnDecrypt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDecrypt.Click
         Dim pwd As New FormAskPassword
         If pwd.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
